@@ -64,7 +64,7 @@ Public MustInherit Class FormTest
         Return file
     End Function
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
         BoxCloser.Dispose()
         If Form IsNot Nothing Then Form.Dispose()
         Socat.Kill()
