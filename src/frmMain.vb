@@ -274,8 +274,9 @@ Evt_Err:
             Exit Sub
         End If
 
-        If (lFile \ iPageByte = 0) Then
+        If (iPageByte = 0 OrElse lFile \ iPageByte = 0) Then
             MsgBox("No Hex file is opened !")
+            Exit Sub
         End If
         iPageMax = lFile \ iPageByte
         If (lFile Mod iPageByte = 0) Then iPageMax = iPageMax - 1

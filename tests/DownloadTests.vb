@@ -40,7 +40,7 @@ Public Class DownloadTests
         Assert.Equal("Load ESC40A firmware OK!" & vbCrLf & "Firmware load OK!", Form.txtFile.Text)
         Assert.Equal(data, CType(Member("FlashBuf"), Byte()).Take(data.Length))
         Assert.Empty(Directory.GetFiles(ProgramFolder, "temp.ini*"))
-        Assert.Equal(0, MessageBoxes)
+        Assert.Empty(Messages)
     End Sub
 
     <Fact>

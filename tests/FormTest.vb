@@ -8,7 +8,7 @@ Public MustInherit Class FormTest
 
     Protected ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Friend Form As frmMain
-    Protected MessageBoxes As Integer
+    Protected ReadOnly Messages As New List(Of String)
     Private ReadOnly Socat As Process
     Private WithEvents BoxCloser As New Timer With {.Interval = 50}
 
@@ -19,7 +19,7 @@ Public MustInherit Class FormTest
         Pump(Function() File.Exists("COM3") AndAlso File.Exists("esc"))
     End Sub
 
-    'Shows the window; message boxes it opens are counted and closed.
+    'Shows the window; the texts of the message boxes it opens are kept in Messages, and the boxes closed.
     Protected Sub ShowForm()
         Form = New frmMain()
         Form.Show()
@@ -29,7 +29,7 @@ Public MustInherit Class FormTest
 
     Private Sub BoxCloser_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles BoxCloser.Tick
         For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot Form).ToList()
-            MessageBoxes += 1
+            Messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
             box.Close()
         Next
     End Sub

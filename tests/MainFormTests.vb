@@ -26,7 +26,7 @@ Public Class MainFormTests
         ShowForm()
         Form.Combo1.Items.Add("COM5")
         Form.Combo1.SelectedIndex = 1
-        Assert.Equal(1, MessageBoxes)
+        Assert.Equal({"Can't open COM5 (errno 2)"}, Messages)
         Assert.Equal("Please Select other COM Port!", Form.lblMsg.Text)
     End Sub
 
@@ -37,7 +37,7 @@ Public Class MainFormTests
         CallMember("open_file", HexFile(data))
         Assert.Equal(data, CType(Member("FlashBuf"), Byte()).Take(36))
         Assert.EndsWith("Firmware load OK!", Form.txtFile.Text)
-        Assert.Equal(0, MessageBoxes)
+        Assert.Empty(Messages)
     End Sub
 
     <Fact>
@@ -48,7 +48,7 @@ Public Class MainFormTests
         IO.File.WriteAllText(file, String.Join(vbCrLf, lines) & vbCrLf)
         ShowForm()
         CallMember("open_file", file)
-        Assert.Equal(1, MessageBoxes)
+        Assert.Equal({"Firmware error in line 1"}, Messages)
     End Sub
 
     <Fact>
