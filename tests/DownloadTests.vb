@@ -6,14 +6,14 @@ Public Class DownloadTests
     Private ReadOnly Server As Process
     Private ReadOnly ProgramFolder As String = Path.GetDirectoryName(GetType(frmMain).Assembly.Location)
     Private ReadOnly ListFile As String = Path.Combine(ProgramFolder, "updatefile.ini")
+    Private ReadOnly Stubs As String = Path.GetFullPath(Path.Combine(ProgramFolder, "..", "..", "..", "..", "stubs"))
 
     Public Sub New()
         Dim free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         free.Start()
         Dim port As Integer = CType(free.LocalEndpoint, Net.IPEndPoint).Port
         free.Stop()
-        Dim stubs As String = Path.GetFullPath(Path.Combine(ProgramFolder, "..", "..", "..", "..", "stubs"))
-        Server = Process.Start(New ProcessStartInfo("mono", String.Join(" ", Path.Combine(ProgramFolder, "WebServer.exe"), port, stubs)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Server = Process.Start(New ProcessStartInfo("mono", String.Join(" ", Path.Combine(ProgramFolder, "WebServer.exe"), port, Stubs)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Server.StandardOutput.ReadLine()
         Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & port)
         File.Delete(ListFile)
@@ -32,7 +32,7 @@ Public Class DownloadTests
 
     <Fact>
     Public Sub LoadServerFirmwareLoadsTheChosenName()
-        Dim records = File.ReadAllLines(Path.Combine(Server.StartInfo.Arguments.Split(" "c)(2), "UpdateHardware", "ESC40A.txt")).Where(Function(l) l.Substring(7, 2) = "00")
+        Dim records = File.ReadAllLines(Path.Combine(Stubs, "UpdateHardware", "ESC40A.txt")).Where(Function(l) l.Substring(7, 2) = "00")
         Dim data As Byte() = records.SelectMany(Function(l) Enumerable.Range(0, CInt("&H" & l.Substring(1, 2))).Select(Function(i) CByte("&H" & l.Substring(9 + 2 * i, 2)))).ToArray()
         ShowForm()
         Form.cmbFile.Text = "ESC40A"
