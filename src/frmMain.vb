@@ -166,19 +166,20 @@ Evt_Err:
     Private Function open_file(ByRef sFile) As Object
         Dim i As Integer
         Dim k As Integer
+        Dim iRecMax As Integer = FileLen(sFile) \ 11   ' a record line holds 11 characters at least.
 
-        Dim ByteCountI(512) As Byte   ' byte count, 记录的数据长度，最大16个字节（32+1XXH）。
-        Dim AddrI(512) As Short  ' address, 记录的起始地址，可用4位16进制数表示，
-        Dim RecLenI(512) As Byte   ' 记录类型，00-数据记录，01-空投记录。
-        Dim DataI(512, 15) As Short   ' Hex 文件的数据。
-        Dim CRCI(512) As Byte
+        Dim ByteCountI(iRecMax) As Byte   ' byte count, 记录的数据长度，最大16个字节（32+1XXH）。
+        Dim AddrI(iRecMax) As Integer  ' address, 记录的起始地址，可用4位16进制数表示，
+        Dim RecLenI(iRecMax) As Byte   ' 记录类型，00-数据记录，01-空投记录。
+        Dim DataI(iRecMax, 15) As Short   ' Hex 文件的数据。
+        Dim CRCI(iRecMax) As Byte
         Dim Hex, Line As String
         Dim J As Integer
         Dim j1 As Byte    ' 记录的数据长度，最大16个字节（32+1XXH）。
 
         '-------------------
         FileOpen(1, CStr(sFile), OpenMode.Binary)
-        lFile = LOF(1)
+        lFile = 0
 
         i = 0
         Do While Loc(1) < LOF(1)
@@ -192,6 +193,7 @@ Evt_Err:
                 ByteCountI(i) = Val("&h" & Mid(Line, 2, 2))
                 J = J + ByteCountI(i)
                 AddrI(i) = Val("&h" & Mid(Line, 4, 4))
+                If AddrI(i) + ByteCountI(i) > lFile Then lFile = AddrI(i) + ByteCountI(i)
                 J = J + (AddrI(i) \ 256) + (AddrI(i) Mod 256)
                 J = J + RecLenI(i)
 
@@ -209,6 +211,11 @@ Evt_Err:
 
                 If (J <> CRCI(i)) Then
                     MsgBox("Firmware error in line " & i)
+                    txtFile.Text = "Firmware error in line " & i
+                    FileClose(1)
+                    FirmwareIsOpen = False
+                    lFile = 0
+                    Exit Function
                 End If
 
                 i = i + 1
@@ -220,10 +227,13 @@ Evt_Err:
         FirmwareIsOpen = True
         FileClose(1)    ' 产生的文件
         '-------------------------
-        ReDim FlashBuf(i * 16)
+        ReDim FlashBuf(lFile)
+        For k = 0 To lFile
+            FlashBuf(k) = 255
+        Next
         For k = 0 To i - 1
             For j1 = 0 To 15
-                FlashBuf(16 * k + j1) = DataI(k, j1)
+                If j1 < ByteCountI(k) Then FlashBuf(AddrI(k) + j1) = DataI(k, j1)
             Next
         Next
 
@@ -274,7 +284,7 @@ Evt_Err:
             Exit Sub
         End If
 
-        If (iPageByte = 0 OrElse lFile \ iPageByte = 0) Then
+        If (iPageByte = 0 OrElse lFile = 0) Then
             MsgBox("No Hex file is opened !")
             Exit Sub
         End If

@@ -32,10 +32,10 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub HexFileFillsTheFlashBuffer()
-        Dim data As Byte() = Enumerable.Range(1, 36).Select(Function(i) CByte(i * 7)).ToArray()
+        Dim data As Byte() = Enumerable.Range(1, 9000).Select(Function(i) CByte(i * 7 Mod 256)).ToArray()
         ShowForm()
         CallMember("open_file", HexFile(data))
-        Assert.Equal(data, CType(Member("FlashBuf"), Byte()).Take(36))
+        Assert.Equal(data, CType(Member("FlashBuf"), Byte()).Take(9000))
         Assert.EndsWith("Firmware load OK!", Form.txtFile.Text)
         Assert.Empty(Messages)
     End Sub
@@ -48,7 +48,9 @@ Public Class MainFormTests
         IO.File.WriteAllText(file, String.Join(vbCrLf, lines) & vbCrLf)
         ShowForm()
         CallMember("open_file", file)
-        Assert.Equal({"Firmware error in line 1"}, Messages)
+        Form.cmdWrite.PerformClick()
+        Assert.Equal({"Firmware error in line 1", "No Hex file is opened !"}, Messages)
+        Assert.Equal("Firmware error in line 1", Form.txtFile.Text)
     End Sub
 
     <Fact>

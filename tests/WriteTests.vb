@@ -60,6 +60,30 @@ Public Class WriteTests
         Assert.StartsWith("Error Command...?", Form.lblMsg.Text)
     End Sub
 
+    <Fact>
+    Public Sub RecordsGoToTheirAddressesAndPagesPastTheFirmwareGoBlank()
+        Dim data As Byte() = Enumerable.Range(1, 80).Select(Function(i) CByte(i)).ToArray()
+        Dim file As String = HexFile(data)
+        Dim lines As String() = IO.File.ReadAllLines(file)
+        IO.File.WriteAllLines(file, {lines(1), lines(0), lines(4), lines(5)})
+        Dim flash As Byte() = data.Take(32).Concat(Enumerable.Repeat(CByte(&HFF), 32)).Concat(data.Skip(64)).Concat(Enumerable.Repeat(CByte(&HFF), 48)).ToArray()
+        ShowForm()
+        OpenFarEnd()
+        CallMember("open_file", file)
+        Send(">")
+        Assert.Equal("<", Receive(1))
+        Send("0dp")
+        Pump(Function() Form.lblMsg.Text.StartsWith("Connect OK"))
+        Form.cmdWrite.PerformClick()
+        Assert.Equal("W", Receive(1))
+        For page As Integer = 0 To 1
+            Send("!")
+            Assert.Equal(New String(flash.Skip(page * 64).Take(64).Select(Function(b) ChrW(b)).ToArray()), Receive(2 + 64 + 1).Substring(2, 64))
+        Next
+        Send("!")
+        Assert.Equal(ChrW(255) & ChrW(255), Receive(2))
+    End Sub
+
     Private Sub OpenFarEnd()
         FarEndInput = New FileStream(Path.Combine(Folder, "esc"), FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1)
         FarEndOutput = New FileStream(Path.Combine(Folder, "esc"), FileMode.Open, FileAccess.Write, FileShare.ReadWrite, 1)
