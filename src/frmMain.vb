@@ -129,6 +129,7 @@ Evt_Err:
         MsgBox((Err.Description))    ' 显示错误信息。
         InitComm = False
         txtFile.Text = "Please check Pelmemex USB linker!"
+        cmdOpenClose.Text = "Open ComPort"
 
     End Function
     Private Sub cmdFree_Click()
@@ -433,6 +434,7 @@ Evt_Err:
 
 erro:
         MsgBox("No firmware can be load")
+        FileClose(1)
         If Not Dir(path, vbNormal) = "" Then Kill(path)
     End Sub
 
@@ -461,6 +463,7 @@ erro:
         k = ""
         On Error GoTo erro
         FileOpen(1, sFile, OpenMode.Input)
+        cmbFile.Items.Clear()
 
         Do While Not EOF(1)
             k = LineInput(1)
