@@ -43,13 +43,7 @@ Public Class WriteTests
         Send("?")
         Assert.Equal("E", Receive(1))
         Assert.StartsWith("No firmware is Load!", Form.lblMsg.Text)
-        CallMember("open_file", HexFile(Enumerable.Range(0, 100).Select(Function(i) CByte(i)).ToArray()))
-        Send(">")
-        Assert.Equal("<", Receive(1))
-        Send("0dp")
-        Pump(Function() Form.lblMsg.Text.StartsWith("Connect OK"))
-        Form.cmdWrite.PerformClick()
-        Assert.Equal("W", Receive(1))
+        LoadConnectAndWrite(HexFile(Enumerable.Range(0, 100).Select(Function(i) CByte(i)).ToArray()))
         Send("!")
         Dim page As String = Receive(2 + 64 + 1)
         Send("@")
@@ -69,6 +63,17 @@ Public Class WriteTests
         Dim flash As Byte() = data.Take(32).Concat(Enumerable.Repeat(CByte(&HFF), 32)).Concat(data.Skip(64)).Concat(Enumerable.Repeat(CByte(&HFF), 48)).ToArray()
         ShowForm()
         OpenFarEnd()
+        LoadConnectAndWrite(file)
+        For page As Integer = 0 To 1
+            Send("!")
+            Assert.Equal(New String(flash.Skip(page * 64).Take(64).Select(Function(b) ChrW(b)).ToArray()), Receive(2 + 64 + 1).Substring(2, 64))
+        Next
+        Send("!")
+        Assert.Equal(ChrW(255) & ChrW(255), Receive(2))
+    End Sub
+
+    'Loads the file, answers at the far end as the bootloader of hardware version 1 (64-byte pages) and presses Write.
+    Private Sub LoadConnectAndWrite(ByVal file As String)
         CallMember("open_file", file)
         Send(">")
         Assert.Equal("<", Receive(1))
@@ -76,12 +81,6 @@ Public Class WriteTests
         Pump(Function() Form.lblMsg.Text.StartsWith("Connect OK"))
         Form.cmdWrite.PerformClick()
         Assert.Equal("W", Receive(1))
-        For page As Integer = 0 To 1
-            Send("!")
-            Assert.Equal(New String(flash.Skip(page * 64).Take(64).Select(Function(b) ChrW(b)).ToArray()), Receive(2 + 64 + 1).Substring(2, 64))
-        Next
-        Send("!")
-        Assert.Equal(ChrW(255) & ChrW(255), Receive(2))
     End Sub
 
     Private Sub OpenFarEnd()
