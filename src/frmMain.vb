@@ -171,7 +171,7 @@ Evt_Err:
 
         Dim ByteCountI(iRecMax) As Byte   ' byte count, 记录的数据长度，最大16个字节（32+1XXH）。
         Dim AddrI(iRecMax) As Integer  ' address, 记录的起始地址，可用4位16进制数表示，
-        Dim RecLenI(iRecMax) As Byte   ' 记录类型，00-数据记录，01-空投记录。
+        Dim RecTypeI(iRecMax) As Byte   ' 记录类型，00-数据记录，01-空投记录。
         Dim DataI(iRecMax, 15) As Short   ' Hex 文件的数据。
         Dim CRCI(iRecMax) As Byte
         Dim Hex, Line As String
@@ -189,14 +189,14 @@ Evt_Err:
             Hex = Hex & Line & Chr(13) & Chr(10)
             J = 0
 
-            RecLenI(i) = Val("&h" & Mid(Line, 8, 2))
-            If (RecLenI(i) = 0) Then
+            RecTypeI(i) = Val("&h" & Mid(Line, 8, 2))
+            If (RecTypeI(i) = 0) Then
                 ByteCountI(i) = Val("&h" & Mid(Line, 2, 2))
                 J = J + ByteCountI(i)
                 AddrI(i) = Val("&h" & Mid(Line, 4, 4))
                 If AddrI(i) + ByteCountI(i) > lFile Then lFile = AddrI(i) + ByteCountI(i)
                 J = J + (AddrI(i) \ 256) + (AddrI(i) Mod 256)
-                J = J + RecLenI(i)
+                J = J + RecTypeI(i)
 
                 For j1 = 0 To 15
                     If j1 < ByteCountI(i) Then
@@ -641,7 +641,7 @@ erro:
         Dim I As Integer
         Dim k As Short
 
-        If iPage < 0 Then GoTo Direccion
+        If iPage < 0 Then GoTo Done
 
         ReDim DataBuf(1)
         If (iPage > iPageMax) Then
@@ -676,7 +676,7 @@ erro:
             DataBuf(k) = iCs
             MSComm1.Output = VB6.CopyArray(DataBuf)
         End If
-Direccion:
+Done:
 
     End Sub
     Private Sub MSComm2_OnComm()
