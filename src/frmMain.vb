@@ -126,7 +126,7 @@ Friend Class frmMain
 
 Evt_Err:
 
-        MsgBox((Err.Description))    ' 显示错误信息。
+        MsgBox(Err.Description)    ' 显示错误信息。
         InitComm = False
         txtFile.Text = "Please check Pelmemex USB linker!"
         cmdOpenClose.Text = "Open ComPort"
@@ -174,19 +174,18 @@ Evt_Err:
         Dim RecTypeI(iRecMax) As Byte   ' 记录类型，00-数据记录，01-空投记录。
         Dim DataI(iRecMax, 15) As Short   ' Hex 文件的数据。
         Dim CRCI(iRecMax) As Byte
-        Dim Hex, Line As String
+        Dim Line As String
         Dim J As Integer
         Dim j1 As Byte    ' 记录的数据长度，最大16个字节（32+1XXH）。
 
         '-------------------
-        FileOpen(1, CStr(sFile), OpenMode.Binary)
+        FileOpen(1, sFile, OpenMode.Binary)
         lFile = 0
 
         i = 0
         Do While Loc(1) < LOF(1)
             Line = LineInput(1)
             System.Windows.Forms.Application.DoEvents()
-            Hex = Hex & Line & Chr(13) & Chr(10)
             J = 0
 
             RecTypeI(i) = Val("&h" & Mid(Line, 8, 2))
@@ -452,7 +451,7 @@ erro:
             txtFile.Text = "Internet Connection Error!"
 
         End If
-        lngRetVal = CInt(DownloadFile(Url, LocalFilename))
+        lngRetVal = DownloadFile(Url, LocalFilename)
 
         MyOpenFileFunction(My.Application.Info.DirectoryPath & "\updatefile.ini")
     End Sub
@@ -649,14 +648,12 @@ erro:
             DataBuf(1) = &HFF
             MSComm1.Output = VB6.CopyArray(DataBuf)
         Else
-            ByteData = iPage \ 256
-            DataBuf(0) = ByteData
-            ByteData = iPage Mod 256
-            DataBuf(1) = ByteData
+            DataBuf(0) = iPage \ 256
+            DataBuf(1) = iPage Mod 256
             MSComm1.Output = VB6.CopyArray(DataBuf)
             iCs = DataBuf(0) + DataBuf(1)
             If (iCs > 255) Then iCs = iCs - 256
-            Sleep((5))
+            Sleep(5)
             ReDim DataBuf(iPageByte)
 
             I = iPage * iPageByte
