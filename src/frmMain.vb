@@ -237,7 +237,7 @@ Evt_Err:
             Next
         Next
 
-        txtFile.Text = txtFile.Text + (Chr(13) & Chr(10) & "Firmware load OK!")
+        txtFile.Text = txtFile.Text + (vbCrLf & "Firmware load OK!")
 
 
         If InitComm(ComSelCnt + 1) Then
@@ -418,7 +418,7 @@ Evt_Err:
         lngRetVal = URLDownloadToFile(0, Url, path, 0, 0)
 
         If lngRetVal <> 0 Then
-            txtFile.Text = "Can not download the firmware!" + Chr(13) + Chr(10) + "Check your internet connection!"
+            txtFile.Text = "Can not download the firmware!" + vbCrLf + "Check your internet connection!"
             Exit Sub
         End If
 
@@ -561,7 +561,7 @@ erro:
                     Me.lblPercent.Text = iProgress & "%"
                     Me.ProgressBar1.Value = iProgress
                     If iPage = 112 Then
-                        txtFile.Text = (txtFile.Text & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Update Firmware OK!" & Chr(13) & Chr(10) & "Disconnect USB wires please!")
+                        txtFile.Text = (txtFile.Text & vbCrLf & vbCrLf & "Update Firmware OK!" & vbCrLf & "Disconnect USB wires please!")
                     End If
                 Case "@"
                     iWaitChar = 1
@@ -584,7 +584,7 @@ erro:
                         If FirmwareIsOpen = False Then
                             Msg("No firmware is Load! please Load the firmware of the ESC")
                         Else
-                            Msg("Error Command..." & sCmd & Chr(13) & Chr(10) & "Check USB wires connection")
+                            Msg("Error Command..." & sCmd & vbCrLf & "Check USB wires connection")
                         End If
                         MSComm1.Output = "E"   ' 发送 E 到串口。
                     End If
@@ -620,7 +620,7 @@ erro:
 
         If (Mid(sInfo, 2, 1) = "d") Then
             sVer = Mid(sInfo, 3, 1)
-            sVer = Chr(13) & Chr(10) & "Bootloader Version" & Str(((Asc(sVer) - 102) / 10) + 1)
+            sVer = vbCrLf & "Bootloader Version" & Str(((Asc(sVer) - 102) / 10) + 1)
             sBuf = sBuf & sVer
             txtFile.Text = sBuf
         End If
